@@ -24,9 +24,9 @@ Public Class MigratieCore
                 retString &= temp & "; "
             Next
 
-            ' Example: one addColumn with number 1 gives "ALTER TABLE ...; UPDATE Basis SET
+            ' Example: one addColumn with number 1 gives "ALTER TABLE ...; UPDATE TblBasis SET
             ' versie=1 WHERE id=1;".
-            retString &= "UPDATE Basis SET versie=" & _migratieNummer & " WHERE id=1;"
+            retString &= "UPDATE TblBasis SET versie=" & _migratieNummer & " WHERE id=1;"
 
             Return retString
         End Get

@@ -9,7 +9,7 @@ Public Class MigratieVersie1
 
     Public Function up() As String Implements IMigratieVersie.up
         ' The default "1" fills existing rows, so the column can be NOT NULL.
-        addColumn("Gebruiker", "feestmuts", New MigratieTypeInt(-1), False, "1")
+        addColumn("TblGebruiker", "feestmuts", New MigratieTypeInt(-1), False, "1")
         Return pQuery
     End Function
 End Class

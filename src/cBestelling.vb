@@ -115,7 +115,7 @@ Public Class cBestelling
         ' Afleveradresprofielen doorlopen
         For Each lAPF In lBestelling.pAfleveradres.pAfleverAdresProfiel
             Dim lArtikel As Artikel = lAPF.pArtikel
-            Dim lSilo As Silo = lAPF.pStdSilo
+            Dim lSilo As String = lAPF.pStdSilo
 
             ' Magazijn regel maken
             lBestelregel = New BestellingRegel
