@@ -62,7 +62,7 @@ Public Class cGebruiker
 
     Public Function getGebruikerByCode(ByVal iCode As String) As Gebruiker
         Dim ret As Gebruiker = Nothing
-        Dim lList As ArrayList
+        Dim lList As IList
         lList = pSessie.CreateCriteria(GetType(Gebruiker)). _
             Add(NHibernate.Criterion.Restrictions.Eq("pActief", True)).List
         For Each g As Gebruiker In lList
