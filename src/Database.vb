@@ -41,7 +41,9 @@ Public Class Database
             lConfiguratie.SetProperty(NHibernate.Cfg.Environment.ConnectionString, iConnectie)
             lConfiguratie.AddInputStream(HbmSerializer.Default.Serialize(GetType(Database).Assembly))
             _sessie = lConfiguratie.BuildSessionFactory().OpenSession()
-            _sessie.Connection.ToString()
+
+            ' De verbinding opvragen opent haar
+            Dim lVerbinding As Data.Common.DbConnection = _sessie.Connection
         Catch ex As Exception
             Throw New ExDbOpenen(ex)
         End Try
