@@ -103,7 +103,11 @@ Public Class Afleveradres
             Return array
         End Get
         Set(value As Machtiging())
-            pMachtigingen = value
+            ' De bestaande lijst vullen, zodat NHibernate haar blijft volgen
+            pMachtigingen.Clear()
+            For Each lMachtiging As Machtiging In value
+                pMachtigingen.Add(lMachtiging)
+            Next
         End Set
     End Property
 
@@ -131,7 +135,11 @@ Public Class Afleveradres
             Return array
         End Get
         Set(value As AfleveradresProfiel())
-            pAfleverAdresProfiel = value
+            ' De bestaande lijst vullen, zodat NHibernate haar blijft volgen
+            pAfleverAdresProfiel.Clear()
+            For Each lProfiel As AfleveradresProfiel In value
+                pAfleverAdresProfiel.Add(lProfiel)
+            Next
         End Set
     End Property
 #End Region

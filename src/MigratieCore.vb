@@ -100,8 +100,9 @@ Public Class MigratieCore
         Else : retQuery &= " NOT NULL"
         End If
 
+        ' ALTER COLUMN neemt geen default aan; die krijgt een eigen ADD CONSTRAINT
         If iDefault IsNot Nothing Then
-            retQuery &= " CONSTRAINT DF_" & iTabel & "_" & iKolom & " DEFAULT '" & iDefault & "'"
+            retQuery &= Environment.NewLine & "ALTER TABLE " & iTabel & " ADD CONSTRAINT DF_" & iTabel & "_" & iKolom & " DEFAULT '" & iDefault & "' FOR " & iKolom
         End If
 
         _migratieLijst.Add(retQuery)

@@ -211,7 +211,11 @@ Public Class Bestelling
             Return tmpArray
         End Get
         Set(ByVal value As BestellingRegel())
-            Me.pBestellingRegel = value
+            ' De bestaande lijst vullen, zodat NHibernate haar blijft volgen
+            Me.pBestellingRegel.Clear()
+            For Each lRegel As BestellingRegel In value
+                BestelRegelToevoegen(lRegel)
+            Next
         End Set
     End Property
 

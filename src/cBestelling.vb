@@ -36,7 +36,7 @@ Public Class cBestelling
         Dim lBestellingList As IList(Of Bestelling) = New List(Of Bestelling)
 
         ' Bestelling ophalen
-        lBestellingList = pSessie.CreateCriteria(GetType(Bestelling)).Add(NHibernate.Criterion.Restrictions.Eq("pStatus", Bestelling.EStatus.GEBRUIKER_AANGEMAAKT)).Add(NHibernate.Criterion.Restrictions.Eq("pGebruiker", iGebruiker)).List(Of Bestelling)()
+        lBestellingList = pSessie.CreateCriteria(GetType(Bestelling)).Add(NHibernate.Criterion.Restrictions.Eq("pStatus", Bestelling.EStatus.GEBRUIKER_AANGEMAAKT)).Add(NHibernate.Criterion.Restrictions.Eq("pGebruiker", iGebruiker)).AddOrder(NHibernate.Criterion.Order.Asc("pId")).List(Of Bestelling)()
 
         ' Als er een laatste bestelling is opgeslagen, deze aan gebruiker tonen.
         If lBestellingList.Count > 0 Then

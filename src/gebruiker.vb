@@ -114,7 +114,11 @@ Public Class Gebruiker
             Return tmpArray
         End Get
         Set(ByVal value As Machtiging())
-            Me.pMachtigingen = value
+            ' De bestaande lijst vullen, zodat NHibernate haar blijft volgen
+            Me.pMachtigingen.Clear()
+            For Each lMachtiging As Machtiging In value
+                Me.pMachtigingen.Add(lMachtiging)
+            Next
         End Set
     End Property
 

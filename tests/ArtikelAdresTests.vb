@@ -23,11 +23,19 @@ Public Class ArtikelAdresTests
         Call New cAfleveradresProfiel(lDatabase).put(New AfleveradresProfiel With {.pAfleverAdres = lAdres, .pArtikel = maakArtikel(lDatabase, "A1"), .pStdSilo = "S1"})
         Call New cMachtiging(lDatabase).put(New Machtiging With {.pAfleverAdres = lAdres, .pGebruiker = maakGebruiker(lDatabase, "boer@mail.nl")})
 
-        Dim lGelezen As Afleveradres = New cAfleveradres(open(lConnectie)).getById(lAdres.pId)
+        Dim lNieuw As Database = open(lConnectie)
+        Dim lGelezen As Afleveradres = New cAfleveradres(lNieuw).getById(lAdres.pId)
         Assert.Equal("Dorpsstraat 1", lGelezen.pAdres)
         Assert.Equal("S1", lGelezen.pAfleverAdresProfielCOM.Single().pStdSilo)
         Assert.Equal("boer@mail.nl", lGelezen.pMachtigingenCOM.Single().pGebruiker.pEmail)
         Assert.Null(New cAfleveradres(lDatabase).getById(99))
+
+        ' Een COM-client zet de lijsten terug: de machtiging blijft, het weggelaten profiel verdwijnt
+        lGelezen.pMachtigingenCOM = lGelezen.pMachtigingenCOM
+        lGelezen.pAfleverAdresProfielCOM = {}
+        Call New cMachtiging(lNieuw).put(New Machtiging With {.pAfleverAdres = lGelezen, .pGebruiker = lGelezen.pMachtigingenCOM(0).pGebruiker})
+        Assert.Equal(2L, voerUit(lConnectie, "SELECT COUNT(*) FROM TblMachtiging"))
+        Assert.Equal(0L, voerUit(lConnectie, "SELECT COUNT(*) FROM TblAfleveradresProfiel"))
     End Sub
 
     <Fact>

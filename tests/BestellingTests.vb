@@ -108,6 +108,13 @@ Public Class BestellingTests
 
         lBestelling.BestelRegelsOpschonen()
         Assert.Equal({lGevuld}, lBestelling.pBestellingRegel)
+
+        ' Regels van een COM-client krijgen hun bestelling en de lijst blijft aanvulbaar
+        Dim lCom As New BestellingRegel
+        lBestelling.pBestellingRegelCOM = {lCom}
+        lBestelling.BestelRegelToevoegen(lLeeg)
+        Assert.Same(lBestelling, lCom.pBestelling)
+        Assert.Equal({lCom, lLeeg}, lBestelling.pBestellingRegel)
     End Sub
 
 End Class

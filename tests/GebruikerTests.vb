@@ -95,6 +95,12 @@ Public Class GebruikerTests
         Assert.Single(lGebruiker.pMachtigingenCOM)
         Assert.Same(lGevonden, New cAfleveradres(lNieuw).getById(lAdres.pId).pMachtigingenCOM(0))
 
+        ' Na een COM-toewijzing neemt de lijst nog een machtiging aan
+        lGebruiker.pMachtigingenCOM = lGebruiker.pMachtigingenCOM
+        lGebruiker.pMachtigingen.Add(New Machtiging With {.pGebruiker = lGebruiker, .pAfleverAdres = New cAfleveradres(lNieuw).getById(lAnderAdres.pId)})
+        Assert.True(lCGebruiker.put(lGebruiker))
+        Assert.Equal(2L, voerUit(lConnectie, "SELECT COUNT(*) FROM TblMachtiging"))
+
         Assert.True(lCMachtiging.delete(lMachtiging))
         Assert.Null(New cMachtiging(open(lConnectie)).getById(lMachtiging.pId))
     End Sub

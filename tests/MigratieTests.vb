@@ -15,6 +15,7 @@ Public Class MigratieTests
             removeTable("TblD")
             addColumn("TblA", "Naam", New MigratieTypeNVarchar(50), False, "x")
             changeColumn("TblA", "Naam", New MigratieTypeNVarchar())
+            changeColumn("TblA", "Naam", New MigratieTypeNVarchar(), False, "y")
             removeColumn("TblA", "Naam")
             addForeignKey("TblA", "BId", "TblB", "Id")
             Return pQuery
@@ -31,6 +32,7 @@ Public Class MigratieTests
             "DROP TABLE TblD; " &
             "ALTER TABLE TblA ADD Naam NVARCHAR(50) NOT NULL CONSTRAINT DF_TblA_Naam DEFAULT 'x'; " &
             "ALTER TABLE TblA ALTER COLUMN Naam NVARCHAR(255) NULL; " &
+            "ALTER TABLE TblA ALTER COLUMN Naam NVARCHAR(255) NOT NULL" & n & "ALTER TABLE TblA ADD CONSTRAINT DF_TblA_Naam DEFAULT 'y' FOR Naam; " &
             "IF EXISTS (SELECT 1 FROM sys.objects WHERE name='DF_TblA_Naam')" & n & "ALTER TABLE TblA DROP DF_TblA_Naam" & n & "ALTER TABLE TblA DROP COLUMN Naam; " &
             "ALTER TABLE TblA ADD CONSTRAINT DF_TblA_BId FOREIGN KEY (BId) REFERENCES TblB(Id); " &
             "UPDATE TblBasis SET versie=7 WHERE id=1;",
