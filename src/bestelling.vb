@@ -15,7 +15,7 @@ Public Class Bestelling
     ''' </summary>
     Private _afleverDatum As Date = Date.Now.AddDays(1)
     Private _bestelDatum As Date = Date.Now
-    Private _opemerking As String
+    Private _opmerking As String
     Private _status As EStatus = EStatus.GEBRUIKER_AANGEMAAKT
     Private _afleveradres As Afleveradres
     Private _gebruiker As Gebruiker
@@ -23,7 +23,7 @@ Public Class Bestelling
     Private _bestellingRegel As IList(Of BestellingRegel) = New List(Of BestellingRegel)
 
 
-#Region "AGGREGABTIES"
+#Region "AGGREGATIES"
 
     ''' <summary>
     ''' Sets the back reference before adding the line. The line collection is mapped inverse, so
@@ -137,10 +137,10 @@ Public Class Bestelling
     <[Property](1, Column:="Opmerking", NotNull:=False)> _
     Public Overridable Property pOpmerking() As String
         Get
-            Return _opemerking
+            Return _opmerking
         End Get
         Set(ByVal Value As String)
-            _opemerking = Value
+            _opmerking = Value
         End Set
     End Property
 
